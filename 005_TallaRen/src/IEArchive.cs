@@ -2,6 +2,9 @@ using System.Net.Security;
 using System.ServiceModel;
 using GamaSystem.EArchive.ServiceA3;
 
+namespace TallaRen
+{
+
 [System.CodeDom.Compiler.GeneratedCode("System.ServiceModel", "4.0.0.0")]
 [ServiceContractAttribute(Namespace="http://earchive.gama-system.com/services", ConfigurationName="IEArchive")]
 public interface IEArchive
@@ -426,4 +429,5 @@ public interface IEArchive
     System.IAsyncResult BeginIsRunning(System.AsyncCallback callback, object asyncState);
     
     bool EndIsRunning(System.IAsyncResult result);
+}
 }
