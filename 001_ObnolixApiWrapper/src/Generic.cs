@@ -433,9 +433,10 @@ namespace Obnolix.ApiWrapper
         /// <summary>
         /// Log level picks the text: "advanced" joins basic and API text with CRLF, "intermediate"
         /// keeps API text only, anything else keeps basic text only. Text accumulates in
-        /// Program.ResponseObj, and the file receives the whole buffer, not just this call's text.
+        /// Program.ResponseObj (unless writeToResponse is false), and the file receives the whole
+        /// buffer, not just this call's text; writeToResponseFile false adds without ending it.
         /// </summary>
-        public static void CreateResponse(string resultApi = null, string resultBasic = null, bool writeToResponseFile = false, string encoding = null, bool overwriteResponseFile = true)
+        public static void CreateResponse(string resultApi = null, string resultBasic = null, bool writeToResponseFile = true, string encoding = null, bool overwriteResponseFile = true, bool writeToResponse = true)
         {
             string response = null;
             if (string.Equals(Program.Config.ResponseLogLevel, "advanced", StringComparison.OrdinalIgnoreCase))
@@ -458,7 +459,7 @@ namespace Obnolix.ApiWrapper
             {
                 response = resultBasic;
             }
-            if (!string.IsNullOrEmpty(response))
+            if (writeToResponse && !string.IsNullOrEmpty(response))
             {
                 if (Program.Config.WriteToConsole)
                 {

@@ -91,7 +91,7 @@ namespace Obnolix.ApiWrapper
                 }
 
                 //Force exit if user is not authenticated.
-                if (!Auth.IsAuthenticated(exitWithError: exitWithError, invalidAuthToWrite: invalidAuthToWrite))
+                if (!Auth.IsAuthenticated(writeToResponse: exitWithError || invalidAuthToWrite))
                     return;
                 
                 // ## Do a version check, force exit and do auto-update, if new version is available.
@@ -168,7 +168,7 @@ namespace Obnolix.ApiWrapper
                         Client.FullJsonRpcReponse = false;
 
                         //Update has been found and installed, exit.
-                        if (E2Api.TryUpdate(Client, exitIfNotFound: false))
+                        if (E2Api.TryUpdate(Client))
                             Generic.CreateResponse(null, "Update;OK;Latest version successfully installed.", false);
 
                         // Called with no values, this ends the response. It runs whether or not an
