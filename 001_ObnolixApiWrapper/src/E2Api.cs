@@ -1167,9 +1167,9 @@ namespace Obnolix.ApiWrapper
         /// </summary>
         private static bool IsInFolder(string filePath, string relativeFile)
         {
-            string folder = Path.GetFullPath(filePath + "\\").TrimEnd('\\');
+            string folder = Path.GetFullPath(filePath + "\\").TrimEnd('\\', '/');
             string target = Path.GetDirectoryName(Path.GetFullPath(filePath + relativeFile));
-            return target != null && string.Equals(folder, target.TrimEnd('\\'), StringComparison.OrdinalIgnoreCase);
+            return target != null && string.Equals(folder, target.TrimEnd('\\', '/'), StringComparison.OrdinalIgnoreCase);
         }
 
 

@@ -58,9 +58,8 @@ namespace Obnolix.ApiWrapper.Support
                     else
                         sw.AppendLine();
                   
-                    // The bound stops one short of the column count, so the last column is never
-                    // written.
-                    for (int reader = 0; reader < iColCount - 1; reader++)
+                    // Every column name is written, each followed by the delimiter.
+                    for (int reader = 0; reader < iColCount; reader++)
                     {
                         string value = table.Columns[reader].ColumnName;
                         sw.Append(value);
@@ -74,17 +73,18 @@ namespace Obnolix.ApiWrapper.Support
                     else
                         sw.AppendLine();
                 }
-                for (int reader = 0; reader < iColCount - 1; reader++)
+                for (int reader = 0; reader < iColCount; reader++)
                 {
                     if (includeResponseMarkup && reader == 0)
                         sw.Append(rowValues[0]);
 
-                    // DBNull cells write nothing, not even a delimiter, so later values move left
-                    // in that row.
+                    // DBNull cells write nothing but their delimiter, so later values keep their
+                    // columns.
                     if (!(dr[reader] is DBNull))
-                        sw.Append(dr[reader] + delimiter);
+                        sw.Append(dr[reader]);
+                    sw.Append(delimiter);
 
-                    if (reader == iColCount - 2)
+                    if (reader == iColCount - 1)
                     {
                         // Row ends are written here for every row but the last; the last row is
                         // closed after the loop.
