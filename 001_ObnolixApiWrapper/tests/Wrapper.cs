@@ -95,9 +95,26 @@ sealed class Wrapper : IDisposable
         return path;
     }
 
+    /// <summary>Waits for a relaunched program to write the text into the response file.</summary>
+    public string WaitFor(string text)
+    {
+        for (int i = 0; i < 300; i++, Thread.Sleep(100))
+        {
+            try
+            {
+                string response = File.ReadAllText(ResponsePath);
+                if (response.Contains(text))
+                    return response;
+            }
+            catch (IOException) { }
+        }
+        return File.Exists(ResponsePath) ? File.ReadAllText(ResponsePath) : "";
+    }
+
     public void Dispose()
     {
-        stub.Kill();
+        if (!stub.HasExited)
+            stub.Kill();
         stub.WaitForExit();
     }
 }
