@@ -739,10 +739,12 @@ namespace Obnolix.ApiWrapper
 
             var responseJson = new JObject();
 
-            // For eRacun only the final id is returned; otherwise the raw create response is.
+            // For eRacun the final id is returned with the create result; otherwise the raw create
+            // response is.
             if (eracun)
             {
                 responseJson["id"] = xmlFileId;
+                responseJson["result"] = resultCreate["result"];
                 return responseJson;
             }
             return (JObject)resultCreate;

@@ -4,11 +4,17 @@
 uploads, GET /<directory>/File/<id> downloads), over an in-memory store seeded from a data folder
 (users.json, entities.json, files/<id>/<name>) and a packages folder (<app id>/<version>/...).
 Usage: server.py [--port 8731] [--directory obnolix] [--data DIR] [--packages DIR]"""
-import argparse, base64, copy, datetime, email.parser, email.policy, hashlib, json, os, re, secrets, threading, uuid
+import argparse, base64, copy, datetime, email.parser, email.policy, hashlib, hmac, json, os, re, secrets, threading, uuid
+import xml.etree.ElementTree as ET
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 
 HERE = os.path.dirname(os.path.abspath(__file__))
 COOKIE = "obnolix.e3.session"
+UBL = {"inv": "urn:oasis:names:specification:ubl:schema:xsd:Invoice-2",
+       "cac": "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2",
+       "cbc": "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2"}
+DS = "http://www.w3.org/2000/09/xmldsig#"
+SIGNING_KEY = secrets.token_bytes(32)  # the stand-in's own signing key, new at each start
 
 
 def sha1hex(text):
@@ -91,6 +97,8 @@ class Store:
         self.users = json.load(open(os.path.join(data_dir, "users.json"), encoding="utf-8"))
         self.entities = json.load(open(os.path.join(data_dir, "entities.json"), encoding="utf-8"))
         self.files, self.challenges, self.sessions = {}, {}, {}
+        for received in self.entities.get("eInvoiceInbox", []):  # received while the stand-in runs
+            received.setdefault("DatumUraPrejema", datetime.datetime.now().isoformat(timespec="seconds"))
         files_dir = os.path.join(data_dir, "files")
         for file_id in (os.listdir(files_dir) if os.path.isdir(files_dir) else []):
             for name in os.listdir(os.path.join(files_dir, file_id)):
@@ -127,6 +135,30 @@ class Store:
         file_id = str(uuid.uuid4())
         self.files[file_id] = (name, content)
         return file_id
+
+    def file_of(self, link):
+        """The stored file that a "File/<id>?..." link names, as (id, name, content)."""
+        file_id = (link or "").split("File/", 1)[-1].split("?")[0]
+        if file_id not in self.files:
+            raise RpcError("File not found", "No stored file for '%s'." % link)
+        return (file_id,) + self.files[file_id]
+
+    def find(self, row_id):
+        """The row with that Id in any entity, with its entity name."""
+        for name, rows in self.entities.items():
+            for row in rows:
+                if row.get("Id") == row_id:
+                    return name, row
+        raise RpcError("Row not found", "No row with Id '%s'." % row_id)
+
+    def xml_of(self, row):
+        """The stored XML file that one of the row's "File/..." fields names."""
+        for value in row.values():
+            if isinstance(value, str) and value.startswith("File/"):
+                file_id, name, content = self.file_of(value)
+                if name.lower().endswith(".xml"):
+                    return file_id, name, content
+        raise RpcError("No XML", "The row names no stored XML file.")
 
     def session_user(self, session):
         user = self.sessions.get(session)
@@ -236,6 +268,158 @@ def get_package(store, params, ctx):
     return package
 
 
+def text(element, path):
+    found = element.find(path, UBL)
+    return found.text.strip() if found is not None and found.text else None
+
+
+def parse_invoice(store, content, entity, row_id, persist, emit):
+    """Reads a UBL 2.1 invoice into a master row (its header) and detail rows (its lines), stored
+    in entity and entity_Postavke when persist is set; row_id names a master row to update."""
+    try:
+        root = ET.fromstring(content)
+    except ET.ParseError as e:
+        raise RpcError("Invalid XML", "XML is not well-formed: %s" % e)
+    master = {"StevilkaRacuna": text(root, "cbc:ID"), "DatumRacuna": text(root, "cbc:IssueDate"),
+              "Izdajatelj": text(root, "cac:AccountingSupplierParty/cac:Party/cac:PartyName/cbc:Name"),
+              "ZnesekRacuna": text(root, "cac:LegalMonetaryTotal/cbc:PayableAmount")}
+    key = store.key(entity)
+    if persist:
+        existing = [r for r in store.rows(entity) if row_id and r.get("Id") == row_id]
+        row = existing[0] if existing else store.create(entity, {})
+        row.update(master)
+        row_id = row["Id"]
+    else:
+        row_id = row_id or str(uuid.uuid4())
+    lines = [{"Zap_st": i + 1, "Naziv": text(line, "cac:Item/cbc:Name"), "Kolicina": text(line, "cbc:InvoicedQuantity"),
+              "Znesek": text(line, "cbc:LineExtensionAmount"), key + "MC": row_id}
+             for i, line in enumerate(root.findall("cac:InvoiceLine", UBL))]
+    if persist:
+        lines = [store.create(entity + "_Postavke", line) for line in lines]
+    return {"master": dict(master, id=row_id) if emit else {"id": row_id}, "details": {key + "_Postavke": lines}}
+
+
+@method("Xml.Parse")
+def xml_parse(store, params, ctx):
+    _, _, content = store.file_of(params.get("xml"))
+    return parse_invoice(store, content, params.get("entity"), params.get("id"), params.get("store"), params.get("emit"))
+
+
+@method("Xml.ParseEx")
+def xml_parse_ex(store, params, ctx):
+    row = params.get("row") or {}
+    source = [r for r in store.rows(row.get("entity")) if r.get("Id") == row.get("id")]
+    if not source:
+        raise RpcError("Row not found", "No row with Id '%s'." % row.get("id"))
+    _, _, content = store.file_of(source[0].get(row.get("field") or "Racun"))
+    return parse_invoice(store, content, params.get("entity"), params.get("id"), params.get("store"), params.get("emit"))
+
+
+def digest(root):
+    """SHA-256 of the document's canonical form without its signature."""
+    unsigned = copy.deepcopy(root)
+    for signature in unsigned.findall("{%s}Signature" % DS):
+        unsigned.remove(signature)
+    return base64.b64encode(hashlib.sha256(ET.canonicalize(ET.tostring(unsigned)).encode()).digest()).decode()
+
+
+def check_invoice(store, row_id):
+    try:
+        _, row = store.find(row_id)
+        root = ET.fromstring(store.xml_of(row)[2])
+    except (RpcError, ET.ParseError) as e:
+        return {"id": row_id, "status": "error", "details": getattr(e, "data", str(e))}
+    signature = root.find("{%s}Signature" % DS)
+    valid = False
+    if signature is not None:
+        value = signature.findtext("{%(ds)s}SignedInfo/{%(ds)s}Reference/{%(ds)s}DigestValue" % {"ds": DS})
+        mac = base64.b64encode(hmac.new(SIGNING_KEY, (value or "").encode(), hashlib.sha256).digest()).decode()
+        valid = value == digest(root) and signature.findtext("{%s}SignatureValue" % DS) == mac
+    xsd = root.tag == "{%s}Invoice" % UBL["inv"] and text(root, "cbc:ID") is not None and text(root, "cbc:IssueDate") is not None
+    return {"id": row_id, "status": "ok", "signature": str(signature is not None), "valid": str(valid),
+            "xsdvalid": str(xsd), "details": "Signed." if signature is not None else "Not signed."}
+
+
+def sign_invoice(store, row_id):
+    try:
+        _, row = store.find(row_id)
+        file_id, name, content = store.xml_of(row)
+        root = ET.fromstring(content)
+    except (RpcError, ET.ParseError) as e:
+        return {"id": row_id, "status": "error", "reason": getattr(e, "data", str(e))}
+    if root.find("{%s}Signature" % DS) is not None:
+        return {"id": row_id, "status": "error", "reason": "The invoice is already signed."}
+    value = digest(root)
+    signature = ET.SubElement(root, "{%s}Signature" % DS)
+    reference = ET.SubElement(ET.SubElement(signature, "{%s}SignedInfo" % DS), "{%s}Reference" % DS, URI="")
+    ET.SubElement(reference, "{%s}DigestValue" % DS).text = value
+    ET.SubElement(signature, "{%s}SignatureValue" % DS).text = base64.b64encode(
+        hmac.new(SIGNING_KEY, value.encode(), hashlib.sha256).digest()).decode()
+    store.files[file_id] = (name, ET.tostring(root, encoding="utf-8", xml_declaration=True))
+    return {"id": row_id, "status": "ok", "reason": ""}
+
+
+def deploy_invoice(store, row_id):
+    try:
+        store.find(row_id)[1]["Poslano"] = datetime.datetime.now().isoformat(timespec="seconds")
+        return {"id": row_id, "status": "ok"}
+    except RpcError:
+        return {"id": row_id, "status": "error"}
+
+
+def import_invoices(store, args):
+    """Moves the received invoices of the dates given into PF_eRacuni."""
+    inbox = store.rows("eInvoiceInbox")
+    moved = [r for r in inbox if args.get("FromDate", "") <= r["DatumUraPrejema"][:10] <= args.get("ToDate", "9999")]
+    for received in moved:
+        inbox.remove(received)
+        store.create("PF_eRacuni", dict(received, Id=str(uuid.uuid4()), Status="Prejet"))
+    return {"imported": len(moved)}
+
+
+@method("Extension.Execute")
+def extension(store, params, ctx):
+    name, args = params.get("extension"), params.get("args") or {}
+    if name == "eInvoiceImporter":
+        return import_invoices(store, args)
+    if name == "eInvoiceChecker":
+        return [check_invoice(store, i) for i in args.get("Ids") or []]
+    if name == "eInvoiceSigner":
+        return [sign_invoice(store, i) for i in args.get("Ids") or []]
+    if name == "eInvoiceDeployer":
+        return {"invoices": [deploy_invoice(store, i) for i in args.get("Ids") or []]}
+    raise RpcError("Unknown extension", name)
+
+
+def pdf(lines):
+    """A one-page PDF that shows the lines of text."""
+    body = "BT /F1 12 Tf 50 780 Td " + " ".join("(%s) Tj 0 -16 Td" % l.replace("\\", "\\\\").replace("(", "\\(").replace(")", "\\)")
+                                                for l in lines) + " ET"
+    objects = ["<< /Type /Catalog /Pages 2 0 R >>", "<< /Type /Pages /Kids [3 0 R] /Count 1 >>",
+               "<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Contents 4 0 R /Resources << /Font << /F1 5 0 R >> >> >>",
+               "<< /Length %d >>\nstream\n%s\nendstream" % (len(body), body),
+               "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica >>"]
+    out, offsets = "%PDF-1.4\n", []
+    for i, obj in enumerate(objects):
+        offsets.append(len(out))
+        out += "%d 0 obj\n%s\nendobj\n" % (i + 1, obj)
+    xref = len(out)
+    out += "xref\n0 %d\n0000000000 65535 f \n" % (len(objects) + 1) + "".join("%010d 00000 n \n" % o for o in offsets)
+    return (out + "trailer\n<< /Size %d /Root 1 0 R >>\nstartxref\n%d\n%%%%EOF\n" % (len(objects) + 1, xref)).encode("latin-1", "replace")
+
+
+@method("File.ConvertFileToPdfCloud")
+def convert_to_pdf(store, params, ctx):
+    file_id, name, content = store.file_of("File/" + (params.get("file") or ""))
+    lines = ["Converted from %s (%d bytes)" % (name, len(content))] + \
+        [l for l in content.decode("utf-8", "replace").splitlines() if l.strip()][:40]
+    pdf_name = os.path.splitext(name)[0] + ".pdf"
+    new_id = store.put_file(pdf_name, pdf(lines))
+    if params.get("deleteSource"):
+        del store.files[file_id]
+    return {"uri": "File/" + new_id, "details": {"file": {"name": pdf_name}}}
+
+
 def run(store, call, ctx):
     """Answers one call: {"id", "result"} or {"id", "error"}."""
     name, params = call.get("method"), call.get("params") or {}
@@ -255,15 +439,15 @@ def run(store, call, ctx):
 
 def run_batch(store, calls, ctx):
     """Runs the entries in order; in a $.BeginSynchronizedBatch {transaction: true} batch a failing
-    entry undoes the changes that the batch made."""
-    answers, snapshot = [], None
+    entry undoes the changes that the batch made. The two markers answer with the batch's id."""
+    answers, snapshot, batch = [], None, {"values": [{"id": str(uuid.uuid4())}]}
     for call in calls:
         if call.get("method") == "$.BeginSynchronizedBatch":
             if (call.get("params") or {}).get("transaction"):
                 snapshot = copy.deepcopy(store.entities)
-            answers.append({"id": call.get("id"), "result": {}})
+            answers.append({"id": call.get("id"), "result": batch})
         elif call.get("method") == "$.EndSynchronizedBatch":
-            answers.append({"id": call.get("id"), "result": {}})
+            answers.append({"id": call.get("id"), "result": batch})
         else:
             answers.append(run(store, call, ctx))
     if snapshot is not None and any("error" in a for a in answers):
