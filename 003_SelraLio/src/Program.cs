@@ -16,8 +16,8 @@ namespace SelraLio
     class Program
     {
         static Logger log = LogManager.GetCurrentClassLogger();
-        private static string url = "https://invoices.example/Service.ashx";
-        private static string uploadUrl = @"https://invoices.example/Upload.ashx";
+        private static string url = System.Configuration.ConfigurationManager.AppSettings["url"] ?? "https://invoices.example/Service.ashx";
+        private static string uploadUrl = System.Configuration.ConfigurationManager.AppSettings["uploadUrl"] ?? @"https://invoices.example/Upload.ashx";
         /// <summary>
         /// The mutex name is machine-wide, so any second copy of the tool started while one runs
         /// finds it already held.
