@@ -288,9 +288,9 @@ Public Class FormPodpisovanjeXml
         argBrowse.RestoreDirectory = False
 
         If argBrowse.ShowDialog() = DialogResult.OK Then
-            ' Keeps the text after the last backslash: "C:\a\b.xml" gives "b.xml". The chosen
-            ' folder is not copied, so signing still uses the folder box.
-            Dim argTmp As String = StrReverse(StrReverse(argBrowse.FileName).Substring(0, InStr(StrReverse(argBrowse.FileName), "\", CompareMethod.Text) - 1))
+            ' Keeps the file name: "C:\a\b.xml" gives "b.xml". The chosen folder is not copied, so
+            ' signing still uses the folder box.
+            Dim argTmp As String = IO.Path.GetFileName(argBrowse.FileName)
             TextBoxDatotekaZaPodpisat.Text = argTmp
         End If
 
