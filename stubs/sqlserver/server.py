@@ -9,8 +9,8 @@ import datetime, os, re, socketserver, sqlite3, struct, sys, threading
 
 HERE = os.path.dirname(os.path.abspath(__file__))
 COLLATION = bytes([0x09, 0x04, 0xD0, 0x00, 0x34])  # SQL_Latin1_General_CP1_CI_AS
-PLP_NULL, PLP_UNKNOWN = 0xFFFFFFFFFFFFFFFF, 0xFFFFFFFFFFFFFFFE
-INTN, NVARCHAR, BIGVARBINARY, BIGBINARY, BIGVARCHAR = 0x26, 0xE7, 0xA5, 0xAD, 0xA7
+PLP_NULL = 0xFFFFFFFFFFFFFFFF
+INTN, NVARCHAR, BIGVARBINARY, BIGBINARY = 0x26, 0xE7, 0xA5, 0xAD
 DONE_FINAL, DONE_COUNT, DONE_ERROR = 0x00, 0x10, 0x02
 LOCK = threading.Lock()
 
@@ -60,29 +60,22 @@ class Reader:
             parts.append(self.take(size))
 
     def value(self):
-        """One parameter's TYPE_INFO and value."""
+        """One parameter's TYPE_INFO and value: intn, nvarchar or (var)binary, max ones as PLP."""
         kind = self.unpack("B")
-        if kind in (INTN, 0x68, 0x6D):  # intn, bitn, floatn
+        if kind == INTN:
             self.unpack("B")
             size = self.unpack("B")
-            raw = self.take(size)
-            if size == 0:
-                return None
-            return struct.unpack("<" + {1: "B", 2: "h", 4: "i", 8: "q"}[size] if kind != 0x6D else "<" + {4: "f", 8: "d"}[size], raw)[0]
-        if kind in (0x38, 0x7F):  # int, bigint
-            return self.unpack("i" if kind == 0x38 else "q")
-        if kind in (NVARCHAR, BIGVARCHAR, 0xEF, 0xAF, BIGVARBINARY, BIGBINARY):
+            return struct.unpack("<" + {4: "i", 8: "q"}[size], self.take(size))[0] if size else None
+        if kind in (NVARCHAR, BIGVARBINARY, BIGBINARY):
             limit = self.unpack("H")
-            if kind in (NVARCHAR, BIGVARCHAR, 0xEF, 0xAF):
+            if kind == NVARCHAR:
                 self.take(5)
             if limit == 0xFFFF:
                 raw = self.plp()
             else:
                 size = self.unpack("H")
                 raw = None if size == 0xFFFF else self.take(size)
-            if raw is None or kind in (BIGVARBINARY, BIGBINARY):
-                return raw
-            return raw.decode("utf-16-le") if kind in (NVARCHAR, 0xEF) else raw.decode("cp1252")
+            return raw.decode("utf-16-le") if raw is not None and kind == NVARCHAR else raw
         raise ValueError("TDS type 0x%02X is not served by this stand-in" % kind)
 
 
@@ -248,8 +241,6 @@ class Session(socketserver.BaseRequestHandler):
                         self.send(self.store_invoice(params) + done(0xFE, DONE_FINAL))
                     else:
                         raise ValueError("Could not find stored procedure '%s'." % name)
-                elif kind == 0x06:  # attention
-                    self.send(done(0xFD, 0x20))
             except (sqlite3.Error, ValueError) as e:
                 self.send(error(str(e)) + done(0xFD, DONE_ERROR))
 
