@@ -158,7 +158,9 @@ namespace Obnolix.ApiWrapper
             foreach (JToken item in answer is JArray ? answer.Children().ToList() : new List<JToken> { answer })
             {
                 JToken rows = item["result"]?["data"];
-                if (rows is JArray)
+                if (item["error"] != null)
+                    Generic.CreateResponse(null, item.ToString(), false);
+                else if (rows is JArray)
                 {
                     DataTable table = JsonConvert.DeserializeObject<DataTable>(rows.ToString());
                     table.TableName = "data";

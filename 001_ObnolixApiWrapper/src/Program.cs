@@ -81,6 +81,7 @@ namespace Obnolix.ApiWrapper
                     {
                         //Exit program as soon as the new version has been provided.
                         Generic.CreateResponse(null, null, true, null, false);
+                        return;
                     }
                     else
                     {
@@ -91,8 +92,14 @@ namespace Obnolix.ApiWrapper
                 }
 
                 //Force exit if user is not authenticated.
-                if (!Auth.IsAuthenticated(writeToResponse: exitWithError || invalidAuthToWrite))
+                // Only a failure ends the response here; on success the command ends it, and
+                // "autoupdateauth" ends it in the check itself.
+                if (!Auth.IsAuthenticated(writeToResponse: invalidAuthToWrite))
+                {
+                    if (exitWithError)
+                        Generic.CreateResponse(null, null);
                     return;
+                }
                 
                 // ## Do a version check, force exit and do auto-update, if new version is available.
                 if (Config.AutoUpdateOverride)

@@ -70,6 +70,7 @@ public class BuiltInCommandSetTests : IDisposable
         {
             string marked = csv.SignedIn("customrequest", csv.Write("r.json", request));
             Assert.EndsWith("<headData>Id;STATUS_DB;Naziv;</headData>\n<bodyData>\n<rowData>p-1;;ACME d.o.o.;</rowData>\n<rowData>p-2;NOV;Beta d.d.;</rowData>\n</bodyData>", marked.Replace("\r\n", "\n"));
+            Assert.Contains("\"message\": \"Method not found\"", csv.Run("customrequest", csv.Write("e.json", "{\"method\":\"Data.NoSuchMethod\",\"params\":{}}")));
         }
         using (var csv = new Wrapper(new Dictionary<string, string> { { "ResponseType", "csv" }, { "IncludeResponseMarkup", "false" } }))
         {

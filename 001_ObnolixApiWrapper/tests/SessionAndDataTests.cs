@@ -128,8 +128,8 @@ public class SessionAndDataTests : IDisposable
     [Fact]
     public void AddtologAppendsAndConsolePrints()
     {
-        string first = wrapper.Run("version");
-        Assert.Equal(first + "\r\n\r\n" + first, wrapper.Append("version", "addtolog"));
+        string first = wrapper.SignedIn("getdata", "Partnerji");
+        Assert.Equal(first + "\r\n\r\n" + first, wrapper.Append("getdata", "Partnerji", "addtolog"));
         wrapper.Run("version", "console");
         Assert.Contains("Version;OK;Current:", wrapper.Output);
     }

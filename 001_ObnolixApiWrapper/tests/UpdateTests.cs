@@ -66,6 +66,7 @@ public class UpdateTests : IDisposable
         Assert.Contains("Applying update... ", response);
         Assert.DoesNotContain("IFStatus", response);
         Assert.Contains(Installed, wrapper.WaitFor(Installed));
+        Assert.DoesNotContain("Unhandled Exception", wrapper.Errors);
     }
 
     [Fact]

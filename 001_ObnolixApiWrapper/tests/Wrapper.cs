@@ -20,6 +20,7 @@ sealed class Wrapper : IDisposable
     public readonly string Dir = Path.Combine(Path.GetTempPath(), "obnolix-" + Guid.NewGuid().ToString("N"));
     public readonly int Port;
     public string Output;
+    public string Errors;
     readonly Process stub;
 
     public Wrapper(Dictionary<string, string> settings = null, string packages = null)
@@ -70,14 +71,16 @@ sealed class Wrapper : IDisposable
     {
         var info = new ProcessStartInfo("mono", "\"" + Path.Combine(Dir, "Obnolix.ApiWrapper.exe") + "\" " + string.Join(" ", args.Select(a => "\"" + a + "\"")))
         {
-            UseShellExecute = false, RedirectStandardOutput = true, WorkingDirectory = Dir,
+            UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true, WorkingDirectory = Dir,
         };
         info.EnvironmentVariables["MONO_IOMAP"] = "all";
         info.EnvironmentVariables["BROWSER_LOG"] = Path.Combine(Dir, "urls.txt");
         using (var process = Process.Start(info))
         {
+            var errors = process.StandardError.ReadToEndAsync();
             Output = process.StandardOutput.ReadToEnd();
             Assert.True(process.WaitForExit(120000));
+            Errors = errors.Result;
         }
         return File.Exists(ResponsePath) ? File.ReadAllText(ResponsePath) : "";
     }
