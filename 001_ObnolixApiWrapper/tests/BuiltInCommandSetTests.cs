@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Net;
-using Obnolix.ApiWrapper;
 using Xunit;
 
 // help, dl, dlonly, dlfiles and customrequest, which Program hands to BuiltInCommandSet.
@@ -80,12 +79,9 @@ public class BuiltInCommandSetTests : IDisposable
     }
 
     [Fact]
-    public void TryExecuteRefusesAnUnknownNameAndHandsBackACommandsException()
+    public void AHandledCommandErrorAndAnUnknownFirstArgumentAreReported()
     {
-        var commands = new BuiltInCommandSet(null, null, TextWriter.Null);
-        var arguments = new CmdLineArguments(new[] { "dlfiles" }, new List<string>());
-        Assert.False(commands.TryExecute("nope", arguments, out Exception handled));
-        Assert.True(commands.TryExecute("dlfiles", arguments, out handled));
-        Assert.Equal("Dl;ERROR;Too few arguments provided!", handled.Message);
+        Assert.EndsWith("Dl;ERROR;Too few arguments provided!", wrapper.SignedIn("dlfiles", wrapper.Dir));
+        Assert.EndsWith("Default behavior not implemented, use a valid argument instead!", wrapper.Run("nosuchcommand"));
     }
 }

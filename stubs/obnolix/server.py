@@ -3,7 +3,10 @@
 (POST /<directory>/json.rpc, single calls and batches) and its File endpoint (POST /<directory>/File
 uploads, GET /<directory>/File/<id> downloads), over an in-memory store seeded from a data folder
 (users.json, entities.json, files/<id>/<name>) and a packages folder (<app id>/<version>/...).
-Usage: server.py [--port 8731] [--directory obnolix] [--data DIR] [--packages DIR]"""
+Usage: server.py [--port 8731] [--directory obnolix] [--data DIR] [--packages DIR]
+The eInvoiceSigner extension makes the stand-in's own signature (a SHA-256 digest of the document
+and an HMAC of it with a key new at each start), not a XAdES one, and eInvoiceChecker verifies only
+that scheme; its XSD check looks only at the root element, ID and IssueDate."""
 import argparse, base64, copy, datetime, email.parser, email.policy, hashlib, hmac, json, os, re, secrets, threading, uuid
 import xml.etree.ElementTree as ET
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
@@ -273,9 +276,9 @@ def text(element, path):
     return found.text.strip() if found is not None and found.text else None
 
 
-def parse_invoice(store, content, entity, row_id, persist, emit):
+def parse_invoice(store, content, entity, row_id):
     """Reads a UBL 2.1 invoice into a master row (its header) and detail rows (its lines), stored
-    in entity and entity_Postavke when persist is set; row_id names a master row to update."""
+    in entity and entity_Postavke; row_id names a master row to update."""
     try:
         root = ET.fromstring(content)
     except ET.ParseError as e:
@@ -284,25 +287,20 @@ def parse_invoice(store, content, entity, row_id, persist, emit):
               "Izdajatelj": text(root, "cac:AccountingSupplierParty/cac:Party/cac:PartyName/cbc:Name"),
               "ZnesekRacuna": text(root, "cac:LegalMonetaryTotal/cbc:PayableAmount")}
     key = store.key(entity)
-    if persist:
-        existing = [r for r in store.rows(entity) if row_id and r.get("Id") == row_id]
-        row = existing[0] if existing else store.create(entity, {})
-        row.update(master)
-        row_id = row["Id"]
-    else:
-        row_id = row_id or str(uuid.uuid4())
-    lines = [{"Zap_st": i + 1, "Naziv": text(line, "cac:Item/cbc:Name"), "Kolicina": text(line, "cbc:InvoicedQuantity"),
-              "Znesek": text(line, "cbc:LineExtensionAmount"), key + "MC": row_id}
+    existing = [r for r in store.rows(entity) if row_id and r.get("Id") == row_id]
+    row = existing[0] if existing else store.create(entity, {})
+    row.update(master)
+    lines = [store.create(entity + "_Postavke", {"Zap_st": i + 1, "Naziv": text(line, "cac:Item/cbc:Name"),
+                                                   "Kolicina": text(line, "cbc:InvoicedQuantity"),
+                                                   "Znesek": text(line, "cbc:LineExtensionAmount"), key + "MC": row["Id"]})
              for i, line in enumerate(root.findall("cac:InvoiceLine", UBL))]
-    if persist:
-        lines = [store.create(entity + "_Postavke", line) for line in lines]
-    return {"master": dict(master, id=row_id) if emit else {"id": row_id}, "details": {key + "_Postavke": lines}}
+    return {"master": {"id": row["Id"]}, "details": {key + "_Postavke": lines}}
 
 
 @method("Xml.Parse")
 def xml_parse(store, params, ctx):
     _, _, content = store.file_of(params.get("xml"))
-    return parse_invoice(store, content, params.get("entity"), params.get("id"), params.get("store"), params.get("emit"))
+    return parse_invoice(store, content, params.get("entity"), params.get("id"))
 
 
 @method("Xml.ParseEx")
@@ -312,7 +310,7 @@ def xml_parse_ex(store, params, ctx):
     if not source:
         raise RpcError("Row not found", "No row with Id '%s'." % row.get("id"))
     _, _, content = store.file_of(source[0].get(row.get("field") or "Racun"))
-    return parse_invoice(store, content, params.get("entity"), params.get("id"), params.get("store"), params.get("emit"))
+    return parse_invoice(store, content, params.get("entity"), params.get("id"))
 
 
 def digest(root):

@@ -112,7 +112,7 @@ def done(token, status, count=0):
     return struct.pack("<BHHQ", token, status, 0xC1, count)
 
 
-def column_type(name, values, types):
+def column_type(name, types):
     declared = types.get(name.lower(), "")
     if "BIGINT" in declared:
         return "bigint"
@@ -120,14 +120,11 @@ def column_type(name, values, types):
         return "int"
     if "BINARY" in declared or "BLOB" in declared:
         return "varbinary"
-    if declared:
-        return "nvarchar"
-    sample = next((v for v in values if v is not None), None)
-    return {int: "bigint", bytes: "varbinary"}.get(type(sample), "nvarchar")
+    return "nvarchar"
 
 
 def result_set(names, rows, types):
-    kinds = [column_type(n, [r[i] for r in rows], types) for i, n in enumerate(names)]
+    kinds = [column_type(n, types) for n in names]
     meta = struct.pack("<BH", 0x81, len(names))
     for name, kind in zip(names, kinds):
         meta += struct.pack("<IH", 0, 0x0001)  # user type, nullable
@@ -196,11 +193,8 @@ class Session(socketserver.BaseRequestHandler):
         self.send(table + b"\xFF" + data)
 
     def login(self, payload):
-        self.packet_size = struct.unpack("<I", payload[8:12])[0] or 4096
         ack = struct.pack("<B", 1) + struct.pack(">I", 0x74000004) + b_varchar("stubs/sqlserver") + bytes([15, 0, 0, 0])
-        self.send(env_change(1, b_varchar("SelraLio"), b_varchar("master")) +
-                  env_change(7, struct.pack("<B", 5) + COLLATION, b"\x00") +
-                  env_change(4, b_varchar(str(self.packet_size)), b_varchar("4096")) +
+        self.send(env_change(7, struct.pack("<B", 5) + COLLATION, b"\x00") +
                   struct.pack("<BH", 0xAD, len(ack)) + ack + done(0xFD, DONE_FINAL))
 
     def run_sql(self, sql, params, token):
