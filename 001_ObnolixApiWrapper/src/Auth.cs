@@ -118,7 +118,7 @@ namespace Obnolix.ApiWrapper
 			List<String> methods = new List<String> ();
 			methods.Add ("Auth.IdentifyUsername");
 	    	result = E2Api.SendJsonRpcRequest(methods, new Dictionary<string, object>() { { "username", user["username"] }}, "IdentifyUsername;OK;User.Name:"+user["username"], true);
-			if (result ["error"] != null || result ["result"] == null) 
+			if (result == null || result ["error"] != null || result ["result"] == null) 
 			{
 				return false;
 			}
@@ -127,7 +127,7 @@ namespace Obnolix.ApiWrapper
 			methods.Clear ();
 			methods.Add ("Auth.AuthenticateUsername");
 	    	result = E2Api.SendJsonRpcRequest(methods, new Dictionary<string, object>() { { "challenge", result ["result"].ToString () }, { "proof", proof }, { "persist", true }}, "AuthenticateUsername;OK;User.Name:"+user["username"], true);
-			if (result ["error"] != null || result ["result"] == null) 
+			if (result == null || result ["error"] != null || result ["result"] == null) 
 			{
 				return false;
 			}
@@ -139,7 +139,7 @@ namespace Obnolix.ApiWrapper
 		{
 			var methods = new List<String>() { "Auth.SignOut" };
 	    	result = E2Api.SendJsonRpcRequest(methods, null, null, true);
-			if (result ["error"] == null)
+			if (result != null && result ["error"] == null)
 			{
 				//Success, destroy cookies.
 				Program.Client.ClearCookies ();
@@ -158,7 +158,7 @@ namespace Obnolix.ApiWrapper
                 }
             }
 
-			if (result != null && result ["error"] != null) {
+			if (result == null || result ["error"] != null) {
 				return false;
 			}
 			return true;

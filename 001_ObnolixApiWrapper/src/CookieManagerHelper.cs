@@ -236,7 +236,7 @@ namespace Obnolix.ApiWrapper
             }
             else
             {
-                container.GetCookies(requestUri);
+                cookieCollection = container.GetCookies(requestUri);
             }
 
             return cookieCollection;

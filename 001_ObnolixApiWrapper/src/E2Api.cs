@@ -374,7 +374,7 @@ namespace Obnolix.ApiWrapper
             // overrides both with "Ni eračun".
             autoInvoiceStatus = autosend ? "Pripravljen" : "Nov";
             // Metadata special group for invoice entity.
-            values.Add("Status", field.Equals("customInvoice") ? "Ni eračun" : autoInvoiceStatus);
+            values["Status"] = field.Equals("customInvoice") ? "Ni eračun" : autoInvoiceStatus;
             values.Add("DatumUraPrejema", DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss"));
             values.Add("IzvorPrejema", "DAW-ERP");
             // Requires Auth.SessionInfo to have been loaded by an earlier session call.
@@ -531,8 +531,8 @@ namespace Obnolix.ApiWrapper
                     }
                     else
                     {
-                        // The batch result also contains the begin and end marker entries, so
-                        // those are reported too; a marker lacking result.values would throw.
+                        // The batch result also contains the begin and end marker entries, which
+                        // carry no result.values and are not reported.
                         JArray result2 = SendJsonRpcRequestAsBatch(method, parameters, transaction: false, batchRolledBack: out bool rolledBack);
                         foreach (JObject elem in result2)
                         {
@@ -540,6 +540,8 @@ namespace Obnolix.ApiWrapper
                             {
                                 throw new Exception(elem.ToString());
                             }
+                            if (elem == result2.First || elem == result2.Last)
+                                continue;
                             // The first error stops the loop, and attachments already created
                             // stay.
                             Generic.CreateResponse(null, $"IFPrilogeCreate;OK;{elem.GetValue("result")["values"][0]["id"]}", writeToResponse: true);
@@ -1197,7 +1199,7 @@ namespace Obnolix.ApiWrapper
 
             result = SendJsonRpcRequest(method, parameters[0]);
 
-            if (result["error"] != null || result.Value<string>("status") == "error")
+            if (result["error"] != null || result["result"]?.Value<string>("status") == "error")
             {
                 // A status-only error has no "error" token, so a generic message is used.
                 if (string.IsNullOrEmpty(result["error"]?.ToString()))

@@ -186,7 +186,7 @@ namespace Obnolix.ApiWrapper
                 // with one, only the caller's message is logged.
                 if (string.IsNullOrEmpty(message))
                 {
-                    message = "ParseJsonRequestObject;ERROR" + ex.Message;
+                    message = "ParseJsonRequestObject;ERROR;" + ex.Message;
                     CreateResponse(ex.Message, message, false, null, true);
                 }
                 else
@@ -198,12 +198,13 @@ namespace Obnolix.ApiWrapper
         }
 
         /// <summary>
-        /// Backslashes must be doubled before quotes are escaped; the other order would double the
-        /// backslashes just added, e.g. a"b would end up a\\"b instead of a\"b.
+        /// Escapes quotes, backslashes and control characters, e.g. a"b becomes a\"b and a line
+        /// break \n.
         /// </summary>
         private static string EscapeJsonString(string value)
         {
-            return value.Replace("\\", "\\\\").Replace("\"", "\\\"");
+            string quoted = JsonConvert.ToString(value);
+            return quoted.Substring(1, quoted.Length - 2);
         }
 
         /// <summary>
@@ -224,7 +225,7 @@ namespace Obnolix.ApiWrapper
                 }
                 count++;
                 result.Append('"');
-                result.Append(pair.Key);
+                result.Append(EscapeJsonString(pair.Key));
                 result.Append('"');
                 result.Append(": ");
                 if (pair.Value == null)
@@ -858,6 +859,7 @@ namespace Obnolix.ApiWrapper
                 }
                 catch (Exception ex)
                 {
+                    client.Dispose();
                     throw new Exception("Dl;ERROR; Unsuccessfully downloaded: " + ex.Message);
                 }
             }

@@ -151,9 +151,9 @@ namespace Obnolix.ApiWrapper
                         if (versionResponse == null)
                             throw new Exception("Version;ERROR;Error parsing Json object!");
 
-                        // The local version comes from the calling assembly, and the server
+                        // The local version comes from this program's assembly, and the server
                         // version comes from the "result" field of AutoUpdate.GetVersion.
-                        Generic.CreateResponse(null, "Version;OK;Current:" + Assembly.GetCallingAssembly().GetName().Version + ";Actual:" + versionResponse.Value<string>("result"));
+                        Generic.CreateResponse(null, "Version;OK;Current:" + Assembly.GetExecutingAssembly().GetName().Version + ";Actual:" + versionResponse.Value<string>("result"));
                     }
                     catch (Exception ex)
                     {
@@ -276,11 +276,11 @@ namespace Obnolix.ApiWrapper
 
                         if (!Auth.Authenticate(UserAuth, out authErrorResponse))
                         {
-                            errorResponse = authErrorResponse.ToString();
+                            errorResponse = authErrorResponse?.ToString();
 
                             // This assumes an authentication error response always has an
-                            // error.message field.
-                            authResponse = "Authentication;ERROR;" + authErrorResponse["error"]["message"];
+                            // error.message field; a failed request has already been reported.
+                            authResponse = "Authentication;ERROR;" + authErrorResponse?["error"]["message"];
                         }
                         else
                         {
@@ -322,8 +322,8 @@ namespace Obnolix.ApiWrapper
                     JToken signOutResponse;
                     if (!Auth.SignOut(out signOutResponse))
                     {
-                        Generic.CreateResponse(signOutResponse.ToString(),
-                            "Signout;ERROR;" + signOutResponse["error"]["message"]);
+                        Generic.CreateResponse(signOutResponse?.ToString(),
+                            "Signout;ERROR;" + signOutResponse?["error"]["message"]);
                     }
                     else
                     {
@@ -607,7 +607,7 @@ namespace Obnolix.ApiWrapper
                         }
 
                         //DAW is trying to Update entity data in the table STACK by creating a new object with the asociated file.
-                        if(Arguments.ArgCount >= 3 && Arguments["arg3"].StartsWith("stack"))
+                        if(fileId != null && Arguments.ArgCount >= 3 && Arguments["arg3"].StartsWith("stack"))
                         {
                             //Add cutom field value which is not opitional in the stack or Data.Create API
                             customFields.Add("FileLocation", $"File/{fileId}");
@@ -760,9 +760,8 @@ namespace Obnolix.ApiWrapper
                         JObject resultData = (JObject)getEntityDataResponse["result"];
                         if(resultData == null)
                         {
-                            // This runs only when "result" is null, and calling ToString on it
-                            // then throws, so the catch block reports the error.
-                            Generic.CreateResponse(getEntityDataResponse["result"].ToString(), "Perxmltodb;ERROR;Error parsing Json object for Data.GetEntityData!");
+                            // This runs only when "result" is null, so the whole answer is logged.
+                            Generic.CreateResponse(getEntityDataResponse.ToString(), "Perxmltodb;ERROR;Error parsing Json object for Data.GetEntityData!");
                             break;
                         }
 

@@ -36,7 +36,9 @@ public class EInvoiceTests : IDisposable
     {
         string kv = wrapper.Write("kv.txt", "\"Opomba\":\"iz KV\"");
         string scans = wrapper.Write("a.pdf", "pdf") + "," + wrapper.Write("b.docx", "docx") + "!c";
-        string id = Created(wrapper.SignedIn("ieracun", Invoice, "V#" + kv, "S#" + scans, "E#IF_eRacuni", "F#Racun"));
+        string response = wrapper.SignedIn("ieracun", Invoice, "V#" + kv, "S#" + scans, "E#IF_eRacuni", "F#Racun");
+        Assert.Equal(2, Regex.Matches(response, "IFPrilogeCreate;OK;").Count);
+        Assert.Contains("SignatureCheck;OK;", response);
         Assert.Contains("\"Opomba\": \"iz KV\"", Rows("IF_eRacuni"));
         string attachments = Rows("IF_eRacuni_Priloge");
         Assert.Matches("\"Zap_st\": 1,\n\\s*\"Naziv_priloge\": \"a.pdf\"", attachments);
@@ -46,13 +48,14 @@ public class EInvoiceTests : IDisposable
     }
 
     [Fact]
-    public void IeracunReadsTheAttachmentListForABareScanArgumentAndReportsAMissingKvFile()
+    public void IeracunReadsTheAttachmentListForABareScanArgumentAndReportsAMissingKvFileOrAFailedConversion()
     {
         wrapper.Write("priloge.txt", wrapper.Write("c.pdf", "pdf"));
         string id = Created(wrapper.SignedIn("ieracun", Invoice, "S#", "F#customInvoice"));
         Assert.Contains("\"Status\": \"Ni eračun\"", Rows("IF_eRacuni"));
         Assert.Contains("\"Naziv_priloge\": \"c.pdf\"", Rows("IF_eRacuni_Priloge"));
         Assert.EndsWith("Given file doesn't exists", wrapper.Run("ieracun", Invoice, "V#" + Path.Combine(wrapper.Dir, "missing.txt")));
+        Assert.Contains("File;ERROR;Internal error occured during conversion to pdf.", wrapper.Run("ieracun", Invoice, "S#" + wrapper.Write("empty.docx", "") + "!c"));
     }
 
     [Fact]

@@ -409,6 +409,8 @@ def pdf(lines):
 @method("File.ConvertFileToPdfCloud")
 def convert_to_pdf(store, params, ctx):
     file_id, name, content = store.file_of("File/" + (params.get("file") or ""))
+    if not content:  # nothing to convert
+        return {"status": "error"}
     lines = ["Converted from %s (%d bytes)" % (name, len(content))] + \
         [l for l in content.decode("utf-8", "replace").splitlines() if l.strip()][:40]
     pdf_name = os.path.splitext(name)[0] + ".pdf"
@@ -437,15 +439,15 @@ def run(store, call, ctx):
 
 def run_batch(store, calls, ctx):
     """Runs the entries in order; in a $.BeginSynchronizedBatch {transaction: true} batch a failing
-    entry undoes the changes that the batch made. The two markers answer with the batch's id."""
-    answers, snapshot, batch = [], None, {"values": [{"id": str(uuid.uuid4())}]}
+    entry undoes the changes that the batch made. The two markers answer with an empty result."""
+    answers, snapshot = [], None
     for call in calls:
         if call.get("method") == "$.BeginSynchronizedBatch":
             if (call.get("params") or {}).get("transaction"):
                 snapshot = copy.deepcopy(store.entities)
-            answers.append({"id": call.get("id"), "result": batch})
+            answers.append({"id": call.get("id"), "result": {}})
         elif call.get("method") == "$.EndSynchronizedBatch":
-            answers.append({"id": call.get("id"), "result": batch})
+            answers.append({"id": call.get("id"), "result": {}})
         else:
             answers.append(run(store, call, ctx))
     if snapshot is not None and any("error" in a for a in answers):

@@ -44,7 +44,7 @@ namespace Obnolix.ApiWrapper.Support
             if( headers != null )
                 rowValues = headers[tableName];
 
-            // An empty table writes no header, and with markup only the closing row and body tags.
+            // An empty table writes nothing.
             foreach (DataRow dr in table.Rows)
             {
                 // Print column names on the top 
@@ -101,7 +101,7 @@ namespace Obnolix.ApiWrapper.Support
                 currentRow++;
             }
 
-            if ( includeResponseMarkup )
+            if ( includeResponseMarkup && currentRow > 0 )
             {
                 sw.Append( rowValues[1] );
                 sw.AppendLine();
