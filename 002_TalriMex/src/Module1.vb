@@ -61,10 +61,8 @@ Module Module1
 
             '/* ------------------------------------ komanda ki jo poslje nadrejeni program za izvedbo akcije   C M D    C M D    L I N I J A ------------------------------- */
             If (Microsoft.VisualBasic.Command.Length > 0) Then
-                ' Everything after this point is lowercased, so the password, the search text and
-                ' file paths reach the services and the file system in lower case. Key lookup in
-                ' GetPart is case-insensitive either way.
-                lsStrCmd = Microsoft.VisualBasic.Command.ToLower
+                ' Values keep their letter case; key lookup in GetPart is case-insensitive.
+                lsStrCmd = Microsoft.VisualBasic.Command
 
                 ' Takes the text after the first occurrence of the key anywhere in the line, then
                 ' cuts it at the first "#". A missing key yields "". Example:
@@ -115,11 +113,11 @@ Module Module1
                 ' letter case, since both sides are upper-cased.
                 Dim FinServis_Servis As New TalriMex.VelbetixWebServisReference.Service1
 
-                Dim sFileP As New StreamReader(DpiPotInIme, Text.Encoding.GetEncoding("UTF-8"))
-                ' The whole file is read into one string as UTF-8 and sent together with the name
-                ' to store it under.
-                Dim sted As Boolean = FinServis_Servis.HraniDpi(DpiPotInImeHraniKot, sFileP.ReadToEnd())
-                sFileP.Close()
+                Using sFileP As New StreamReader(DpiPotInIme, Text.Encoding.GetEncoding("UTF-8"))
+                    ' The whole file is read into one string as UTF-8 and sent together with the name
+                    ' to store it under.
+                    Dim sted As Boolean = FinServis_Servis.HraniDpi(DpiPotInImeHraniKot, sFileP.ReadToEnd())
+                End Using
 
                 '/* Konec programa */
                 System.Diagnostics.Process.GetCurrentProcess.Kill()
@@ -173,10 +171,12 @@ Module Module1
 
                 Catch ex As Exception
                     ' Err.Number is filled from the caught exception, and only 5 writes the
-                    ' fallback file. Any other exception is swallowed with no file written, so
-                    ' tmpPP.xml keeps what an earlier run left.
+                    ' fallback file. Any other exception removes tmpPP.xml, so no result of an
+                    ' earlier run is left to read.
                     If Err.Number = 5 Then  '/* invalid procedure call or argument - lahko je "padec" dostopa do oblaka ce je na FTP uporabnik arhiviral datoteke */
                         Call ZapisiStream(My.Application.Info.DirectoryPath & "\tmpPP.xml", "<PrsFind xmlns=""http://www.ajpes.si/xml_sheme/prs-info/PrsDataFind"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""><PrsData><Popolno_ime>Dostop do javno objavljenih podatkov ni mogoč. (A)</Popolno_ime></PrsData></PrsFind>")
+                    Else
+                        File.Delete(My.Application.Info.DirectoryPath & "\tmpPP.xml")
                     End If
                 End Try
             End If
@@ -201,6 +201,8 @@ Module Module1
                 Catch ex As Exception
                     If Err.Number = 5 Then    '/* invalid procedure call or argument - lahko je "padec" dostopa do oblaka ce je na FTP uporabnik arhiviral datoteke */
                         Call ZapisiStream(My.Application.Info.DirectoryPath & "\tmpPPFin.xml", "<PP_Partner><Partner><PartnerNaziv1>Dostop do javno objavljenih podatkov ni mogoč. (F)</PartnerNaziv1></Partner></PP_Partner>")
+                    Else
+                        File.Delete(My.Application.Info.DirectoryPath & "\tmpPPFin.xml")
                     End If
                 End Try
             End If
@@ -242,13 +244,13 @@ Module Module1
 
                         _magR &= "<Sektor></Sektor>"
 
-                        _magR &= "<PartnerNaziv1>" & _zavezanec.xmlNaziv & "</PartnerNaziv1>"
+                        _magR &= "<PartnerNaziv1>" & New XmlDocument().CreateTextNode(_zavezanec.xmlNaziv).OuterXml & "</PartnerNaziv1>"
 
                         _magR &= "<PartnerNaziv2></PartnerNaziv2>"
 
                         _magR &= "<PartnerNaziv3></PartnerNaziv3>"
 
-                        _magR &= "<PartnerUlica>" & _zavezanec.xmlNaslov & "</PartnerUlica>"
+                        _magR &= "<PartnerUlica>" & New XmlDocument().CreateTextNode(_zavezanec.xmlNaslov).OuterXml & "</PartnerUlica>"
 
                         _magR &= "<PostaIDP></PostaIDP>"
 
@@ -279,6 +281,8 @@ Module Module1
                 Catch ex As Exception
                     If Err.Number = 5 Then    '/* invalid procedure call or argument - lahko je "padec" dostopa do oblaka ce je na FTP uporabnik arhiviral datoteke */
                         Call ZapisiStream(My.Application.Info.DirectoryPath & "\tmpPPFin.xml", "<PP_Partner><Partner><PartnerNaziv1>Dostop do javno objavljenih podatkov ni mogoč. (F)</PartnerNaziv1></Partner></PP_Partner>")
+                    Else
+                        File.Delete(My.Application.Info.DirectoryPath & "\tmpPPFin.xml")
                     End If
                 End Try
             End If

@@ -73,9 +73,13 @@ Public Class TalriMexTests
     End Sub
 
     <Fact>
-    Public Sub TaxpayerLookupJoinsAccountsWithHash()
+    Public Sub TaxpayerLookupJoinsAccountsWithHashAndEscapesTheName()
         Run("""Ws=I#IskalniNiz=12345678""")
         Assert.Contains("<TRR>SI56020100012345678#SI56047000000123456#</TRR>", Result("tmpPPFin.xml"))
+        Run("""Ws=I#IskalniNiz=99999999""")
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml(Result("tmpPPFin.xml"))
+        Assert.Equal("Gradbenik Horvat & sinovi d.d.", doc.SelectSingleNode("//PartnerNaziv1").InnerText)
         Run("""Ws=I#IskalniNiz=nobody""")
         Assert.Contains("<PartnerNaziv1>Ni zadetkov!</PartnerNaziv1>", Result("tmpPPFin.xml"))
     End Sub
@@ -86,8 +90,9 @@ Public Class TalriMexTests
         File.WriteAllText(source, "<Dpi>1</Dpi>")
         Run("""Ws=DPI#DpiPotInIme=" & source & "#DpiPotInImeHraniKot=wrong.xml#p=other""")
         Assert.False(File.Exists(Path.Combine(Store, "wrong.xml")))
-        Run("""Ws=DPI#DpiPotInIme=" & source & "#DpiPotInImeHraniKot=stored.xml#p=YOUR_ACCESS_CODE""")
-        Assert.Equal("<Dpi>1</Dpi>", File.ReadAllText(Path.Combine(Store, "stored.xml")))
+        Run("""Ws=DPI#DpiPotInIme=" & source & "#DpiPotInImeHraniKot=Stored.xml#p=YOUR_ACCESS_CODE""")
+        Assert.Equal("Stored.xml", Path.GetFileName(Directory.GetFiles(Store).Single()))
+        Assert.Equal("<Dpi>1</Dpi>", File.ReadAllText(Path.Combine(Store, "Stored.xml")))
     End Sub
 
     <Fact>
