@@ -162,9 +162,9 @@ namespace SelraLio
                 {     
                     var request = (HttpWebRequest)WebRequest.Create(url + "?StrankaID=" + StrankaID.ToString());
                     LogStuff("client.Execute... " + url);
-                    var response = (HttpWebResponse)request.GetResponse();
                     request.Timeout = TIMOUT;
                     request.ServicePoint.ConnectionLimit = CONN_LIMIT;
+                    var response = (HttpWebResponse)request.GetResponse();
                     if (response.StatusCode == HttpStatusCode.OK)
                     {
 
@@ -369,54 +369,54 @@ namespace SelraLio
             // Every part delimiter in the body is the header boundary prefixed with "--".
             boundary = "--" + boundary;
 
-            using (var requestStream = request.GetRequestStream())
-            {
-                // Write the values
-                foreach (string name in values.Keys)
-                {
-                    var buffer = Encoding.ASCII.GetBytes(boundary + Environment.NewLine);
-                    requestStream.Write(buffer, 0, buffer.Length);
-                    buffer = Encoding.ASCII.GetBytes(string.Format("Content-Disposition: form-data; name=\"{0}\"{1}{1}", name,
-                        Environment.NewLine));
-                    requestStream.Write(buffer, 0, buffer.Length);
-                    // Field values are encoded as UTF-8 so non-ASCII characters in the XML
-                    // survive, while the part headers stay ASCII.
-                    buffer = Encoding.UTF8.GetBytes(values[name] + Environment.NewLine);
-                    requestStream.Write(buffer, 0, buffer.Length);
-                }
-
-                // Write the files
-                foreach (var file in files)
-                {
-                    var buffer = Encoding.ASCII.GetBytes(boundary + Environment.NewLine);
-                    requestStream.Write(buffer, 0, buffer.Length);
-                    buffer = Encoding.UTF8.GetBytes(string.Format("Content-Disposition: form-data; name=\"{0}\"; filename=\"{1}\"{2}", file.Name,
-                        file.Filename, Environment.NewLine));
-                    requestStream.Write(buffer, 0, buffer.Length);
-                    buffer = Encoding.ASCII.GetBytes(string.Format("Content-Type: {0}{1}{1}", file.ContentType,
-                        Environment.NewLine));
-                    requestStream.Write(buffer, 0, buffer.Length);
-
-                    var buffer2 = new byte[4096];
-                    int sz = 0;
-                    while ((sz = file.Stream.Read(buffer2, 0, buffer2.Length)) > 0)
-                    {
-                        requestStream.Write(buffer2, 0, sz);
-                    }
-
-                    // The line break ends the file content before the next delimiter.
-                    buffer = Encoding.ASCII.GetBytes(Environment.NewLine);
-                    requestStream.Write(buffer, 0, buffer.Length);
-                }
-
-                // The closing delimiter carries a trailing "--" that marks the end of the
-                // multipart body.
-                var boundaryBuffer = Encoding.ASCII.GetBytes(boundary + "--");
-                requestStream.Write(boundaryBuffer, 0, boundaryBuffer.Length);
-            }
-
             try
             {
+                using (var requestStream = request.GetRequestStream())
+                {
+                    // Write the values
+                    foreach (string name in values.Keys)
+                    {
+                        var buffer = Encoding.ASCII.GetBytes(boundary + Environment.NewLine);
+                        requestStream.Write(buffer, 0, buffer.Length);
+                        buffer = Encoding.ASCII.GetBytes(string.Format("Content-Disposition: form-data; name=\"{0}\"{1}{1}", name,
+                            Environment.NewLine));
+                        requestStream.Write(buffer, 0, buffer.Length);
+                        // Field values are encoded as UTF-8 so non-ASCII characters in the XML
+                        // survive, while the part headers stay ASCII.
+                        buffer = Encoding.UTF8.GetBytes(values[name] + Environment.NewLine);
+                        requestStream.Write(buffer, 0, buffer.Length);
+                    }
+
+                    // Write the files
+                    foreach (var file in files)
+                    {
+                        var buffer = Encoding.ASCII.GetBytes(boundary + Environment.NewLine);
+                        requestStream.Write(buffer, 0, buffer.Length);
+                        buffer = Encoding.UTF8.GetBytes(string.Format("Content-Disposition: form-data; name=\"{0}\"; filename=\"{1}\"{2}", file.Name,
+                            file.Filename, Environment.NewLine));
+                        requestStream.Write(buffer, 0, buffer.Length);
+                        buffer = Encoding.ASCII.GetBytes(string.Format("Content-Type: {0}{1}{1}", file.ContentType,
+                            Environment.NewLine));
+                        requestStream.Write(buffer, 0, buffer.Length);
+
+                        var buffer2 = new byte[4096];
+                        int sz = 0;
+                        while ((sz = file.Stream.Read(buffer2, 0, buffer2.Length)) > 0)
+                        {
+                            requestStream.Write(buffer2, 0, sz);
+                        }
+
+                        // The line break ends the file content before the next delimiter.
+                        buffer = Encoding.ASCII.GetBytes(Environment.NewLine);
+                        requestStream.Write(buffer, 0, buffer.Length);
+                    }
+
+                    // The closing delimiter carries a trailing "--" that marks the end of the
+                    // multipart body.
+                    var boundaryBuffer = Encoding.ASCII.GetBytes(boundary + "--");
+                    requestStream.Write(boundaryBuffer, 0, boundaryBuffer.Length);
+                }
+
                 using (var response = request.GetResponse())
                 using (var responseStream = new StreamReader(response.GetResponseStream()))
                 {
@@ -431,8 +431,11 @@ namespace SelraLio
                 // exception, so the service's own message is kept.
                 if (e != null && e.Response != null)
                 {
-                    var resp = new StreamReader(e.Response.GetResponseStream()).ReadToEnd();
-                    LogStuff(resp);
+                    using (var errorResponse = e.Response)
+                    using (var errorStream = new StreamReader(errorResponse.GetResponseStream()))
+                    {
+                        LogStuff(errorStream.ReadToEnd());
+                    }
                 }
                 else
                 {

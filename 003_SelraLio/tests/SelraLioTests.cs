@@ -112,6 +112,19 @@ public class SelraLioTests : IDisposable
     }
 
     [Fact]
+    public void UploadServiceUnreachableKeepsTheRowsAndStillDownloads()
+    {
+        string config = Path.Combine(dir, "SelraLio.exe.config");
+        var listener = new TcpListener(IPAddress.Loopback, 0);
+        listener.Start();
+        int closed = ((IPEndPoint)listener.LocalEndpoint).Port;
+        listener.Stop();
+        File.WriteAllText(config, System.Text.RegularExpressions.Regex.Replace(File.ReadAllText(config), @"\d+/Upload", closed + "/Upload"));
+        Assert.Contains("FOR FINISHED; download finished...", Run(connString, "7"));
+        Assert.Equal(4, Query("SELECT Zaporedje FROM terPrejetiRacuniIzmenjava").Count);
+    }
+
+    [Fact]
     public void DownloadStoresEachQueuedInvoiceAndDeletesItOnTheServiceOnceStored()
     {
         string output = Run(connString, "9");
