@@ -18,8 +18,7 @@ Public Class FormPodpisovanjeXml
                 CheckPodpisanDokumentShranivNovoDatoteko.Enabled = False
                 TextBoxMapaZaPodpisat.Text = GetPart(GetPart(argCmd, "Mapa=", 2), "#", 1).Trim()
                 TextBoxDatotekaZaPodpisat.Text = GetPart(GetPart(argCmd, "Datoteka=", 2), "#", 1).Trim()
-                ' Fnz replaces only Nothing or DBNull. An empty Mapa stays empty, and FixPath
-                ' turns it into "\".
+                ' Fnz replaces Nothing, DBNull or "", so a missing Mapa gets the default folder.
                 TextBoxMapaZaPodpisat.Text = FixPath(Fnz(TextBoxMapaZaPodpisat.Text, "C:\Velbetix.Xp\eRacuni\Izdani_eRacuni\"))
                 TextBoxDatotekaZaPodpisat.Text = Fnz(TextBoxDatotekaZaPodpisat.Text, "")
             Else
@@ -60,6 +59,7 @@ Public Class FormPodpisovanjeXml
                 ListViewVsiCertifikati.Items.Add(New ListViewItem(row))
             End If
         Next
+        argStoreMY.Close()
 
         If (ListViewVsiCertifikati.Items.Count > 0) Then
             ListViewVsiCertifikati.Items(0).Selected = True
@@ -80,6 +80,8 @@ Public Class FormPodpisovanjeXml
 
     Private Sub SignWithCerButton_Click(sender As Object, e As EventArgs) Handles SignWithCerButton.Click
 
+        ' As for the batch, PodpisiXml joins the folder directly to the file name.
+        TextBoxMapaZaPodpisat.Text = FixPath(TextBoxMapaZaPodpisat.Text)
         If PodpisiXml(TextBoxDatotekaZaPodpisat.Text) Then
             MsgBox("Podpisano (1/1).", MsgBoxStyle.OkOnly, Text)
         Else
@@ -148,7 +150,7 @@ Public Class FormPodpisovanjeXml
         Dim argKeyInfo As Security.Cryptography.Xml.KeyInfo = Nothing
         Dim argXmlDigitalSignature As Xml.XmlElement = Nothing
         Dim argCerSeleted As Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
-        Dim argStoreMy As Security.Cryptography.X509Certificates.X509Store
+        Dim argStoreMy As Security.Cryptography.X509Certificates.X509Store = Nothing
 
         Try
 
@@ -167,6 +169,8 @@ Public Class FormPodpisovanjeXml
 
         Catch ex As Exception
             Return False
+        Finally
+            If argStoreMy IsNot Nothing Then argStoreMy.Close()
         End Try
 
     End Function
@@ -185,7 +189,7 @@ Public Class FormPodpisovanjeXml
         Dim argKeyInfo As Security.Cryptography.Xml.KeyInfo = Nothing
         Dim argXmlDigitalSignature As Xml.XmlElement = Nothing
         Dim argCerSeleted As Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
-        Dim argStoreMy As Security.Cryptography.X509Certificates.X509Store
+        Dim argStoreMy As Security.Cryptography.X509Certificates.X509Store = Nothing
 
         Try
 
@@ -273,6 +277,8 @@ Public Class FormPodpisovanjeXml
                 MsgBox(ex.Message, MsgBoxStyle.OkOnly, Me.Text)
             End If
 
+        Finally
+            If argStoreMy IsNot Nothing Then argStoreMy.Close()
         End Try
 
     End Function
@@ -380,7 +386,7 @@ Public Class FormPodpisovanjeXml
     End Function
 
     Function Fnz(ByVal argString As Object, ByVal argKajCePrazen As String) As String
-        If argString Is Nothing Or IsDBNull(argString) Then
+        If argString Is Nothing OrElse IsDBNull(argString) OrElse CStr(argString) = "" Then
             Return argKajCePrazen
         Else
             Return argString

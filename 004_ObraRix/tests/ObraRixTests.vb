@@ -103,7 +103,7 @@ Public Class ObraRixTests
         Click(form, "SignWithCerButton_Click")
         Assert.True(Signed("IFA1.xml"))
         Click(form, "SignWithCerButton_Click")
-        Assert.Contains("Podpisovanje XML|Že podpisan dokument " & Folder & "IFA1.xml ne bo ponovno podpisan.", Boxes)
+        Assert.Contains("Podpisovanje XML|Že podpisan dokument " & Folder & "\IFA1.xml ne bo ponovno podpisan.", Boxes)
         Assert.Equal("Podpisovanje XML|Podpisano (0/1).", Boxes.Last())
 
         form.CheckPodpisanDokumentShranivNovoDatoteko.Checked = True
