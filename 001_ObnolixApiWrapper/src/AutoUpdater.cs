@@ -9,7 +9,6 @@ using System.Security.Cryptography;
 using System.Text;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
-using Obnolix.ApiWrapper;
 
 namespace Obnolix.ApiWrapper
 {

@@ -190,7 +190,7 @@ namespace Obnolix.ApiWrapper
                 
                 // Sends the whole padded list, so the result array also contains the begin and end
                 // marker entries.
-                JArray result = (JArray)Program.Client.Call(method, parameters);
+                JArray result = Program.Client.Call(method, parameters);
 
                 // It is important to save updated cookies.
                 if (method.Contains("Auth.AuthenticateUsername"))
@@ -357,10 +357,10 @@ namespace Obnolix.ApiWrapper
                     }
                     else
                     {
-                        Dictionary<string, object> values2 = JObject.Parse(KvContent).ToObject<Dictionary<string, object>>();
+                        Dictionary<string, object> kvValues = JObject.Parse(KvContent).ToObject<Dictionary<string, object>>();
                         // KV values are merged into the upload values; merge precedence is set by
                         // MergeSerialized.
-                        Generic.MergeSerialized(values, values2);
+                        Generic.MergeSerialized(values, kvValues);
                     }
                 }
             }
@@ -468,13 +468,13 @@ namespace Obnolix.ApiWrapper
 
             if (eracun)
             {
-                string fileName2 = "";
+                string attachmentFileName = "";
 
                 // Attachment records are only created when scan uploads produced file ids.
                 if (fileIdsList.Count > 0)
                 {
-                    // fileId and fileName2 carry over between entries; an entry missing a key
-                    // reuses the previous entry's value.
+                    // fileId and attachmentFileName carry over between entries; an entry missing a
+                    // key reuses the previous entry's value.
                     string fileId = "";
                     int methodNum = 1;
 
@@ -487,7 +487,7 @@ namespace Obnolix.ApiWrapper
                         {
                             if (string.Equals(fileIdDict.Key, "fileName", StringComparison.OrdinalIgnoreCase))
                             {
-                                 fileName2 = fileIdDict.Value;
+                                 attachmentFileName = fileIdDict.Value;
                             }
 
                             if (string.Equals(fileIdDict.Key, "fileId", StringComparison.OrdinalIgnoreCase))
@@ -505,8 +505,8 @@ namespace Obnolix.ApiWrapper
                                 "values", new Dictionary<string, object>
                                 {
                                     {"Zap_st", methodNum},
-                                    {"Naziv_priloge", fileName2.Substring(fileName2.LastIndexOf('\\') + 1)},
-                                    {"OpisPriloge", "Račun v obliki " + Path.GetExtension(fileName2)},
+                                    {"Naziv_priloge", attachmentFileName.Substring(attachmentFileName.LastIndexOf('\\') + 1)},
+                                    {"OpisPriloge", "Račun v obliki " + Path.GetExtension(attachmentFileName)},
                                     {"MestoPriloge", "File/" + fileId + "?inline=true"},
                                     {"IF_eRacuniMC", xmlFileId}
                                 }
@@ -521,26 +521,26 @@ namespace Obnolix.ApiWrapper
                     // Two or more go as one non-transactional batch.
                     if (methodNum == 2)
                     {
-                        JToken result2 = SendJsonRpcRequest(method, parameters[0]);
+                        JToken attachmentResult = SendJsonRpcRequest(method, parameters[0]);
 
-                        if (result2["error"] != null)
+                        if (attachmentResult["error"] != null)
                         {
-                            throw new Exception(result2.ToString());
+                            throw new Exception(attachmentResult.ToString());
                         }
-                        Generic.CreateResponse(null, $"IFPrilogeCreate;OK;{result2["result"]["values"][0]["id"]}", writeToResponse: true);
+                        Generic.CreateResponse(null, $"IFPrilogeCreate;OK;{attachmentResult["result"]["values"][0]["id"]}", writeToResponse: true);
                     }
                     else
                     {
                         // The batch result also contains the begin and end marker entries, which
                         // carry no result.values and are not reported.
-                        JArray result2 = SendJsonRpcRequestAsBatch(method, parameters, transaction: false, batchRolledBack: out bool rolledBack);
-                        foreach (JObject elem in result2)
+                        JArray attachmentResult = SendJsonRpcRequestAsBatch(method, parameters, transaction: false, batchRolledBack: out bool rolledBack);
+                        foreach (JObject elem in attachmentResult)
                         {
                             if (elem.GetValue("error") != null)
                             {
                                 throw new Exception(elem.ToString());
                             }
-                            if (elem == result2.First || elem == result2.Last)
+                            if (elem == attachmentResult.First || elem == attachmentResult.Last)
                                 continue;
                             // The first error stops the loop, and attachments already created
                             // stay.
@@ -1082,21 +1082,21 @@ namespace Obnolix.ApiWrapper
                             JObject resultData = result.Value<JObject>("result");
                             if (resultData.GetValue("data") != null)
                             {
-                                JArray resultData1 = resultData.Value<JArray>("data");
-                                if (resultData1.Count > 0)
+                                JArray attachments = resultData.Value<JArray>("data");
+                                if (attachments.Count > 0)
                                 {
                                     // Attachments are numbered from 001 in Zap_st order; the
                                     // counter goes up even for failed entries, so numbering
                                     // follows position.
                                     int priloga = 1;
-                                    WebClient client2 = new WebClient { Encoding = Encoding.UTF8 };
-                                    client2.Headers.Add(HttpRequestHeader.Cookie, authCookieName);
-                                    foreach (JObject resultData2 in resultData1)
+                                    WebClient attachmentClient = new WebClient { Encoding = Encoding.UTF8 };
+                                    attachmentClient.Headers.Add(HttpRequestHeader.Cookie, authCookieName);
+                                    foreach (JObject attachment in attachments)
                                     {
                                         url = null;
                                         try
                                         {
-                                            url = resultData2.Value<string>("MestoPriloge");
+                                            url = attachment.Value<string>("MestoPriloge");
                                             if (!string.IsNullOrEmpty(url))
                                             {
                                                 if (!url.StartsWith("File") ||
@@ -1116,11 +1116,11 @@ namespace Obnolix.ApiWrapper
                                                 // Naziv_priloge comes from the server; the folder
                                                 // check below rejects names containing path parts.
                                                 string iidPrilogaFile = "\\PF" + datumUraPrejema + "_" + id + "_ID" + zapSt +
-                                                                     "_" + priloga.ToString("000") + "_" + resultData2.Value<string>("Naziv_priloge");
+                                                                     "_" + priloga.ToString("000") + "_" + attachment.Value<string>("Naziv_priloge");
                                                 if (!IsInFolder(filePath, iidPrilogaFile))
                                                 {
                                                     throw new InvalidDataException(
-                                                        $"Attachment file name is not valid. Details: {resultData2.Value<string>("Naziv_priloge")}");
+                                                        $"Attachment file name is not valid. Details: {attachment.Value<string>("Naziv_priloge")}");
                                                 }
 
                                                 if (File.Exists(filePath + iidPrilogaFile))
@@ -1128,8 +1128,8 @@ namespace Obnolix.ApiWrapper
                                                     File.Delete(filePath + iidPrilogaFile);
                                                 }
 
-                                                client2.DownloadFile(Program.Config.ServerUrl + url, filePath + iidPrilogaFile);
-                                                if (string.IsNullOrEmpty(client2.ResponseHeaders["content-disposition"]))
+                                                attachmentClient.DownloadFile(Program.Config.ServerUrl + url, filePath + iidPrilogaFile);
+                                                if (string.IsNullOrEmpty(attachmentClient.ResponseHeaders["content-disposition"]))
                                                 {
                                                     File.Delete(filePath + iidPrilogaFile);
                                                     Generic.CreateResponse(null, "Dl;ERROR;" + id + ";(404) File not found: " + url, writeToResponse: true);
@@ -1152,7 +1152,7 @@ namespace Obnolix.ApiWrapper
 
                                         priloga++;
                                     }
-                                    client2.Dispose();
+                                    attachmentClient.Dispose();
                                 }
                             }
                         }

@@ -14,12 +14,6 @@ namespace Obnolix.ApiWrapper
     public static class Generic
     {
         /// <summary>
-        /// Parameterless delegate. Inside this class it hides System.Action, so the readListFile
-        /// lambda in UploadListOfFiles is typed by this declaration.
-        /// </summary>
-        public delegate void Action();
-
-        /// <summary>
         /// Proof is sha1hex(sha1hex(password + salt) + challenge), with the salt taken from the
         /// reversed username. The inner hash does not depend on the challenge, so only the outer
         /// hash changes from one challenge to the next.
@@ -100,7 +94,7 @@ namespace Obnolix.ApiWrapper
                 }
                 // Reference comparison, so only the Encoding.UTF8 instance itself skips the round
                 // trip below.
-                if ((object)encoding == (object)Encoding.UTF8)
+                if (encoding == Encoding.UTF8)
                 {
                     return content;
                 }
@@ -594,8 +588,8 @@ namespace Obnolix.ApiWrapper
         public static JObject UploadFile(string fileName)
         {
             // ServerUrl is concatenated directly, so it must end with "/" to give ".../File". A
-            // result that is not a JSON object throws InvalidCastException.
-            return (JObject)Program.Client.Call(string.Format("{0}File", Program.Config.ServerUrl), fileName);
+            // result that is not a JSON object throws.
+            return Program.Client.Call(string.Format("{0}File", Program.Config.ServerUrl), fileName);
         }
 
         /// <summary>
