@@ -185,10 +185,10 @@ Module Module1
             If (lsStr_Ws.ToUpper = "F") Then
                 Try
                     '/* -------------------------------------------------------------------------------------- Iskalnik PP VELBETIX F --------------------------------------------------------------------------------- */
-                    Dim ServisAJPES_F As New TalriMex.VelbetixWebServisReference.Service1
+                    Dim FinServis_Servis As New TalriMex.VelbetixWebServisReference.Service1
                     lsStr_Rezultat = ""
 
-                    lbRezultat = ServisAJPES_F.VrniPP(lsStr_Rezultat, lsStrFirma_naziv, lsStrFirma_maticna, lsStrFirma_davcna, lsStrFirma_naslov)
+                    lbRezultat = FinServis_Servis.VrniPP(lsStr_Rezultat, lsStrFirma_naziv, lsStrFirma_maticna, lsStrFirma_davcna, lsStrFirma_naslov)
 
                     If (lbRezultat = False) Then
                         ' Unlike the A lookup, only "Ni zadetkov!" is wrapped here.
@@ -211,7 +211,6 @@ Module Module1
             '/* -------------------------------------------------------------------------------------- Iskalnik2 DDV --------------------------------------------------------------------------------- */
             If (lsStr_Ws.ToUpper = "I") Then
                 Try
-                    Dim ServisAJPES_F As New TalriMex.com.zentalix.ddv.Iskalnik2
                     lsStr_Rezultat = ""
 
                     Dim objIskalnik As New com.zentalix.ddv.Iskalnik2
@@ -311,8 +310,6 @@ Module Module1
         Dim strEncoding As String = "UTF-8"
         sFileP = New StreamWriter(argPotInImeDatoteke, False, Text.Encoding.GetEncoding(strEncoding))
 
-        Dim xmlDocI As XmlDocument = New XmlDocument()
-
         ' /* prenesem podatke v datoteko */
         sFileP.WriteLine(argStr)
         sFileP.Close()
@@ -363,7 +360,7 @@ Module Module1
             As Boolean = False) As Long
         Dim dVal As Byte
 
-        Dim dMode As Integer, nCount As Long
+        Dim nCount As Long
         Dim i As Long, iMax As Long, iCnt As Long, sResult As String
 
 

@@ -1,6 +1,9 @@
 Option Strict On
 Option Explicit On
 
+Imports System.Web.Services
+Imports System.Web.Services.Protocols
+Imports System.Xml.Serialization
 
 Namespace VelbetixWebServisReference
     
@@ -214,6 +217,9 @@ Namespace VelbetixWebServisReference
         End Function
     End Class
     
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209")>  _
+    Public Delegate Sub HelloWorldCompletedEventHandler(ByVal sender As Object, ByVal e As HelloWorldCompletedEventArgs)
+    
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code")>  _
@@ -234,6 +240,9 @@ Namespace VelbetixWebServisReference
             End Get
         End Property
     End Class
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209")>  _
+    Public Delegate Sub HelloFin2CompletedEventHandler(ByVal sender As Object, ByVal e As HelloFin2CompletedEventArgs)
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
@@ -256,6 +265,9 @@ Namespace VelbetixWebServisReference
         End Property
     End Class
     
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209")>  _
+    Public Delegate Sub HraniDpiCompletedEventHandler(ByVal sender As Object, ByVal e As HraniDpiCompletedEventArgs)
+    
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code")>  _
@@ -276,6 +288,9 @@ Namespace VelbetixWebServisReference
             End Get
         End Property
     End Class
+    
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209")>  _
+    Public Delegate Sub VrniPPCompletedEventHandler(ByVal sender As Object, ByVal e As VrniPPCompletedEventArgs)
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.34209"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _

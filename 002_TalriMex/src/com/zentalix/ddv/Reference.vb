@@ -349,6 +349,12 @@ Namespace com.zentalix.ddv
         End Property
     End Class
     
+    ''' <summary>
+    ''' Handler signature for the completion of an asynchronous Isci call.
+    ''' </summary>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1098.0")>  _
+    Public Delegate Sub IsciCompletedEventHandler(ByVal sender As Object, ByVal e As IsciCompletedEventArgs)
+    
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1098.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code")>  _
