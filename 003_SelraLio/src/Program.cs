@@ -99,7 +99,7 @@ namespace SelraLio
             {
                 var zaporedje = (long)invoice["Zaporedje"];
                 var xml = invoice["VsebinaXML"] as String;
-                byte[] @file = invoice["Posnetek"] as byte[];
+                byte[] file = invoice["Posnetek"] as byte[];
                 
                 var reqparm = new System.Collections.Specialized.NameValueCollection();
 
@@ -115,11 +115,11 @@ namespace SelraLio
 
 
                 // With no scan the request carries only the form fields and no file part.
-                if (@file != null)
+                if (file != null)
                 {
-                    filex.Stream = new MemoryStream(@file);
+                    filex.Stream = new MemoryStream(file);
                     filesList.Add(filex);
-                    LogStuff("terPrejetiRacuniIzmenjava dolžina posnetka: " + @file.Length);                    
+                    LogStuff("terPrejetiRacuniIzmenjava dolžina posnetka: " + file.Length);                    
                 }
                 else
                 {
@@ -160,7 +160,7 @@ namespace SelraLio
                 long Zaporedje = 0;
                 try
                 {     
-                    var request = (HttpWebRequest)WebRequest.Create(url + "?StrankaID=" + StrankaID.ToString());
+                    var request = (HttpWebRequest)WebRequest.Create(url + "?StrankaID=" + StrankaID);
                     LogStuff("client.Execute... " + url);
                     request.Timeout = TIMOUT;
                     request.ServicePoint.ConnectionLimit = CONN_LIMIT;
@@ -235,7 +235,7 @@ namespace SelraLio
                             LogStuff(ex.Message);
                         }
 
-                        var result = StoreToLocal(connString, resultString, file) == true;
+                        var result = StoreToLocal(connString, resultString, file);
 
                         // DELETE is sent only after the procedure reports success, so an unstored
                         // invoice stays queued on the service and comes back on a later pass or
@@ -286,15 +286,15 @@ namespace SelraLio
         /// Stores one invoice through the stored procedure and returns true only when it returns
         /// the integer 1; null or DBNull counts as failure.
         /// </summary>
-        private static bool StoreToLocal(String connString, String xml, byte[] @file)
+        private static bool StoreToLocal(String connString, String xml, byte[] file)
         {
 
             var paramPsnetek = new SqlParameter("@Posnetek", SqlDbType.Binary);
             // With no scan, Value is left unset and the parameter is marked nullable.
             paramPsnetek.IsNullable = true;
-            if (@file != null)
+            if (file != null)
             {
-                paramPsnetek.Value = @file;
+                paramPsnetek.Value = file;
             }
 
             var o = SqlHelper.ExecuteScalar(connString, CommandType.StoredProcedure, "dbo.qerPrejetiRacuniXmlIzmenjava"
@@ -327,7 +327,7 @@ namespace SelraLio
             // Marking as transferred deletes the local exchange row, so an uploaded invoice is
             // never sent again.
             var cmdText = "DELETE FROM terPrejetiRacuniIzmenjava WHERE Zaporedje=@Zaporedje";
-            var effected = SqlHelper.ExecuteNonQuery(connString, CommandType.Text, cmdText,
+            SqlHelper.ExecuteNonQuery(connString, CommandType.Text, cmdText,
                 new SqlParameter("@Zaporedje", zaporedje)
                 );
         }
