@@ -48,7 +48,6 @@ Public Class FormPodpisovanjeXml
             Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
 
         argStoreMY.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
-        Dim argCertificateKolekcija As New Security.Cryptography.X509Certificates.X509Certificate2Collection()
         Dim argCert As Security.Cryptography.X509Certificates.X509Certificate2
 
         For Each argCert In argStoreMY.Certificates
@@ -101,7 +100,6 @@ Public Class FormPodpisovanjeXml
             Exit Sub
         End If
 
-        Dim argVel As String = ""
         Dim argDirInfo As IO.DirectoryInfo
         Dim argFileInfo As IO.FileInfo
 
@@ -110,11 +108,8 @@ Public Class FormPodpisovanjeXml
 
         Dim argNdel As Integer = 0
         Dim argNvse As Integer = 0
-        Dim argVelDatoteke As Double
 
         For Each argFileInfo In argFileDatoteke
-            argVelDatoteke = Math.Round(argFileInfo.Length / 1024)
-            argVel = argVelDatoteke.ToString
             ' Files are skipped when the name contains "Podpisan" or does not start with "IFA", in
             ' any case. Skipped files are not counted in the total.
             If InStr(argFileInfo.Name, "Podpisan", CompareMethod.Text) > 0 Or UCase(Strings.Left(argFileInfo.Name, 3)) <> "IFA" Then
@@ -140,15 +135,7 @@ Public Class FormPodpisovanjeXml
 
     Function TestirajCerifikat(argSerialNumber As String) As Boolean
         Dim argRSA As Security.Cryptography.RSA = Nothing
-        Dim argCert As Security.Cryptography.X509Certificates.X509Certificate2
         Dim argCertificateKolekcija As Security.Cryptography.X509Certificates.X509Certificate2Collection
-        Dim argDoc As Xml.XmlDocument = Nothing
-        Dim argSignedXml As Security.Cryptography.Xml.SignedXml = Nothing
-        Dim argReference As Security.Cryptography.Xml.Reference = Nothing
-        Dim argC14 As Security.Cryptography.Xml.XmlDsigC14NTransform = Nothing
-        Dim argEvelopedSignature As Security.Cryptography.Xml.XmlDsigEnvelopedSignatureTransform = Nothing
-        Dim argKeyInfo As Security.Cryptography.Xml.KeyInfo = Nothing
-        Dim argXmlDigitalSignature As Xml.XmlElement = Nothing
         Dim argCerSeleted As Security.Cryptography.X509Certificates.X509Certificate2 = Nothing
         Dim argStoreMy As Security.Cryptography.X509Certificates.X509Store = Nothing
 
@@ -159,7 +146,6 @@ Public Class FormPodpisovanjeXml
                         Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
 
             argStoreMy.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
-            argCertificateKolekcija = New Security.Cryptography.X509Certificates.X509Certificate2Collection()
             argCertificateKolekcija = argStoreMy.Certificates.Find(Security.Cryptography.X509Certificates.X509FindType.FindBySerialNumber, argSerialNumber, True)
             ' An empty Find result throws here and the certificate is left out of the list.
             argCerSeleted = argCertificateKolekcija(0)
@@ -179,7 +165,6 @@ Public Class FormPodpisovanjeXml
         PodpisiXml = False
 
         Dim argRSA As Security.Cryptography.RSA = Nothing
-        Dim argCert As Security.Cryptography.X509Certificates.X509Certificate2
         Dim argCertificateKolekcija As Security.Cryptography.X509Certificates.X509Certificate2Collection
         Dim argDoc As Xml.XmlDocument = Nothing
         Dim argSignedXml As Security.Cryptography.Xml.SignedXml = Nothing
@@ -198,7 +183,6 @@ Public Class FormPodpisovanjeXml
                         Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
 
             argStoreMy.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
-            argCertificateKolekcija = New Security.Cryptography.X509Certificates.X509Certificate2Collection()
             ' The certificate is looked up by the serial shown in the hidden text box. With
             ' validOnly True, an empty result makes the index below throw, and the function
             ' returns False.
@@ -283,7 +267,7 @@ Public Class FormPodpisovanjeXml
 
     End Function
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonPrebrskajFile.Click
+    Private Sub ButtonPrebrskajFile_Click(sender As Object, e As EventArgs) Handles ButtonPrebrskajFile.Click
         Dim argBrowse As New System.Windows.Forms.OpenFileDialog()
 
         argBrowse.Title = "Odpri XML dokument"
@@ -296,8 +280,7 @@ Public Class FormPodpisovanjeXml
         If argBrowse.ShowDialog() = DialogResult.OK Then
             ' Keeps the file name: "C:\a\b.xml" gives "b.xml". The chosen folder is not copied, so
             ' signing still uses the folder box.
-            Dim argTmp As String = IO.Path.GetFileName(argBrowse.FileName)
-            TextBoxDatotekaZaPodpisat.Text = argTmp
+            TextBoxDatotekaZaPodpisat.Text = IO.Path.GetFileName(argBrowse.FileName)
         End If
 
     End Sub
