@@ -35,8 +35,7 @@ def el(tag, text=None, *children):
 
 
 def child(body, name):
-    found = body.find("{%s}%s" % (NS, name))
-    return found
+    return body.find("{%s}%s" % (NS, name))
 
 
 def arg_element(body, name):
